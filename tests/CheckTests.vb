@@ -1,0 +1,186 @@
+Public Class CheckTests
+
+    Private Const Marker As String = ChrW(255) & ChrW(6) & ChrW(6)
+
+    <Fact>
+    Public Sub SingleStyleFileCheckPassesAHealthyFileUnchanged()
+        Dim work As String = NewWorkFolder()
+        Using form As New Form1()
+            form.Show()
+            Dim healthy As Byte() = GoodStyle(form, "Main A", "Main B").ToArray()
+            Dim file As String = WriteStyle(work, "good.sty", healthy)
+            RunGo(form, "single", file)
+            Assert.Empty(ListedRows(form))
+            Assert.Equal(healthy, System.IO.File.ReadAllBytes(file))
+            Assert.Equal("1 style files examined and 1 style files corrected.", form.StatusBar1.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StyleFileFolderCheckListsByPathAndFollowsEachSubfolderAnswer()
+        Dim work As String = NewWorkFolder()
+        Using form As New Form1()
+            form.Show()
+            Dim subfolder As String = Directory.CreateDirectory(Path.Combine(work, "sub")).FullName
+            Dim top As String = WriteStyle(work, "top.sty", New Byte(199) {})
+            Dim inner As String = WriteStyle(subfolder, "inner.prs", New Byte(199) {})
+            WriteStyle(work, "notes.txt", New Byte(199) {})
+            form.FolderBrowserDialog1.SelectedPath = work
+
+            Answer("OK", "Yes")
+            form.StyleFileFolderCheckToolStripMenuItem.PerformClick()
+            Answer("OK")
+            form.Button1.PerformClick()
+            Assert.Equal({top & " | Not a valid MIDI File. ", inner & " | Not a valid MIDI File. "}, ListedRows(form))
+            Assert.Equal(top, form.DataGrid1(0, 0))
+
+            Answer("OK", "No")
+            form.StyleFileFolderCheckToolStripMenuItem.PerformClick()
+            Assert.Equal("Open folder: " & work, form.Label2.Text)
+            Answer("OK")
+            form.Button1.PerformClick()
+            Assert.Equal({top & " | Not a valid MIDI File. "}, ListedRows(form))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpenFileListChecksEveryListedFile()
+        Dim work As String = NewWorkFolder()
+        Using form As New Form1()
+            form.Show()
+            Dim good As String = WriteStyle(work, "good.sty", GoodStyle(form, "Main A"))
+            Dim bad As String = WriteStyle(work, "bad.sty", New Byte(199) {})
+            Dim list As String = Path.Combine(work, "list.txt")
+            System.IO.File.WriteAllLines(list, {good, bad})
+            RunGo(form, "list", list)
+            Assert.Equal({bad & " | Not a valid MIDI File. "}, ListedRows(form))
+            Assert.Equal("2 style files examined and 1 style files corrected.", form.StatusBar1.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpenCSVFileRepairsTheErrorsItsRowsReport()
+        Dim work As String = NewWorkFolder()
+        Using form As New Form1()
+            form.Show()
+            Dim file As String = WriteStyle(work, "b.sty", GoodStyle(form, "Main B", "Main C"))
+            Dim skipped As String = WriteStyle(work, "c.sty", GoodStyle(form, "Main B"))
+            Dim row As String() = Enumerable.Repeat("-", 24).ToArray()
+            row(0) = "D" : row(2) = work & Path.DirectorySeparatorChar : row(3) = "b.sty" : row(17) = "no Main A" : row(23) = "Y"
+            Dim other As String() = CType(row.Clone(), String())
+            other(0) = "F" : other(3) = "c.sty"
+            Dim csv As String = Path.Combine(work, "export.csv")
+            System.IO.File.WriteAllLines(csv, {String.Join("|", row), String.Join("|", other)})
+            Answer("OK")
+            RunGo(form, "csv", csv)
+            Assert.Empty(ListedRows(form))
+            Assert.Contains(Marker & "Main A", Latin1(file), StringComparison.Ordinal)
+            Assert.DoesNotContain(Marker & "Main B", Latin1(file), StringComparison.Ordinal)
+            Assert.Contains(Marker & "Main B", Latin1(skipped), StringComparison.Ordinal)
+            Assert.Equal("1 style files examined and 1 style files corrected.", form.StatusBar1.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShortSectionFlagsHoldForTheFileBeingWrittenOnly()
+        Dim work As String = NewWorkFolder()
+        Using form As New Form1()
+            form.Show()
+            form.CheckBox1.Checked = True
+            Dim healthy As Byte() = GoodStyle(form, "Main A").ToArray()
+            Dim truncated As String = WriteStyle(work, "truncated.sty", healthy.Take(healthy.Length - 20))
+            Dim good As String = WriteStyle(work, "good.sty", healthy)
+            Dim list As String = Path.Combine(work, "list.txt")
+            System.IO.File.WriteAllLines(list, {truncated, good})
+            RunGo(form, "list", list)
+            Assert.Equal({truncated & " | Default CASM can not be used. "}, ListedRows(form))
+            Assert.Equal(healthy, System.IO.File.ReadAllBytes(good))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EachRepairStartsFromTheDefaultMeasure()
+        Dim work As String = NewWorkFolder()
+        Using form As New Form1()
+            form.Show()
+            form.CheckBox4.Checked = False
+            Dim sff2 As List(Of Byte) = StyleTrack(form, "Main A")
+            sff2(37) = 50
+            ' A data byte of 160 makes readMidiFile reject the file's own initial measure.
+            Dim corrupt As List(Of Byte) = GoodStyle(form, "Main A")
+            corrupt(corrupt.IndexOf(176) + 3) = 160
+            Dim list As String = Path.Combine(work, "list.txt")
+            System.IO.File.WriteAllLines(list, {WriteStyle(work, "sff2.sty", sff2), WriteStyle(work, "sff1.sty", corrupt)})
+            RunGo(form, "list", list)
+            Assert.Empty(ListedRows(form))
+            Dim written As String = Latin1(Path.Combine(work, "sff1.sty"))
+            Assert.Contains("SFF1", written, StringComparison.Ordinal)
+            Assert.DoesNotContain("SFF2", written, StringComparison.Ordinal)
+            Assert.DoesNotContain(ChrW(160).ToString(), written, StringComparison.Ordinal)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnrepairableFilesAreListedAndTinyFilesDeleted()
+        Dim work As String = NewWorkFolder()
+        Using form As New Form1()
+            form.Show()
+            Dim notMidi As String = WriteStyle(work, "a.sty", New Byte(199) {})
+            Dim bandInABox As String = WriteStyle(work, "b.sty", New Byte() {212, 48, 0, 2}.Concat(New Byte(199) {}))
+            Dim noMainA As String = WriteStyle(work, "c.sty", GoodStyle(form, "Intro A", "Ending A"))
+            Dim tiny As String = WriteStyle(work, "d.sty", StyleTrack(form).Take(99))
+            Dim list As String = Path.Combine(work, "list.txt")
+            System.IO.File.WriteAllLines(list, {notMidi, bandInABox, noMainA, tiny})
+            RunGo(form, "list", list)
+            Assert.Equal({notMidi & " | Not a valid MIDI File. ", bandInABox & " | Band-In-A-Box Style File. ", noMainA & " | No Main A Error can not be repaired. "}, ListedRows(form))
+            Assert.False(System.IO.File.Exists(tiny))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RepairsRestoreTheHeaderDropGarbageAndInsertMissingMarkers()
+        Dim work As String = NewWorkFolder()
+        Using form As New Form1()
+            form.Show()
+            Dim healthy As Byte() = GoodStyle(form, "Main A").ToArray()
+            Dim header As Byte() = CType(healthy.Clone(), Byte())
+            header(2) = 114 : header(3) = 107
+            Dim noMarkers As List(Of Byte) = GoodStyle(form, "Main A")
+            For Each name As String In {"SFF1", "SInt"}
+                noMarkers.RemoveRange(Latin1Of(noMarkers).IndexOf(name, StringComparison.Ordinal) - 4, 8)
+            Next
+            Dim files As String() = {WriteStyle(work, "header.sty", header), WriteStyle(work, "garbage.sty", healthy.Concat(New Byte() {1, 2, 3, 4, 5})), WriteStyle(work, "markers.sty", noMarkers)}
+            Dim list As String = Path.Combine(work, "list.txt")
+            System.IO.File.WriteAllLines(list, files)
+            RunGo(form, "list", list)
+            Assert.Empty(ListedRows(form))
+            Assert.Equal(healthy, System.IO.File.ReadAllBytes(files(0)))
+            Assert.Equal(healthy, System.IO.File.ReadAllBytes(files(1)))
+            Dim inserted As String = Latin1(files(2))
+            Assert.Equal(22, inserted.IndexOf(ChrW(0) & ChrW(255) & ChrW(6) & ChrW(4) & "SFF1" & ChrW(0) & ChrW(255) & ChrW(6) & ChrW(4) & "SInt", StringComparison.Ordinal))
+            Assert.Equal(healthy.Length, inserted.Length)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DefaultCasmIsAddedUnlessProgramChangesPrecedeTheFirstSection()
+        Dim work As String = NewWorkFolder()
+        Using form As New Form1()
+            form.Show()
+            Dim casm As Byte() = DefaultCasm(form)
+            ' Channel pressure (D0 to D7) in place of program changes (C0 to C7).
+            Dim withoutChanges As List(Of Byte) = StyleTrack(form, "Main A")
+            For i As Integer = 100 To 276
+                If withoutChanges(i) >= &HC0 And withoutChanges(i) < &HC8 And withoutChanges(i - 1) < &H80 Then withoutChanges(i) += 16
+            Next
+            Dim added As String = WriteStyle(work, "added.sty", withoutChanges)
+            Dim refused As String = WriteStyle(work, "refused.sty", StyleTrack(form, "Main A"))
+            Dim list As String = Path.Combine(work, "list.txt")
+            System.IO.File.WriteAllLines(list, {added, refused})
+            RunGo(form, "list", list)
+            Assert.Equal({refused & " | Default CASM can not be used. "}, ListedRows(form))
+            Assert.Equal(withoutChanges.Concat(casm), System.IO.File.ReadAllBytes(added))
+        End Using
+    End Sub
+
+End Class
