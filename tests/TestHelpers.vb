@@ -107,6 +107,15 @@ Public Module TestHelpers
     End Function
 
     ''' <summary>
+    ''' Writes a file list of the given paths and returns its path.
+    ''' </summary>
+    Public Function ListOf(ByVal folder As String, ByVal ParamArray files() As String) As String
+        Dim list As String = Path.Combine(folder, "list.txt")
+        System.IO.File.WriteAllLines(list, files)
+        Return list
+    End Function
+
+    ''' <summary>
     ''' Sets the choice as the File menu leaves it after its dialog, then presses Go.
     ''' </summary>
     Public Sub RunGo(ByVal form As Form1, ByVal mode As String, ByVal file As String)
