@@ -50,9 +50,7 @@ Public Class CheckTests
             form.Show()
             Dim good As String = WriteStyle(work, "good.sty", GoodStyle(form, "Main A"))
             Dim bad As String = WriteStyle(work, "bad.sty", New Byte(199) {})
-            Dim list As String = Path.Combine(work, "list.txt")
-            System.IO.File.WriteAllLines(list, {good, bad})
-            RunGo(form, "list", list)
+            RunGo(form, "list", ListOf(work, good, bad))
             Assert.Equal({bad & " | Not a valid MIDI File. "}, ListedRows(form))
             Assert.Equal("2 style files examined and 1 style files corrected.", form.StatusBar1.Text)
         End Using
@@ -90,9 +88,7 @@ Public Class CheckTests
             Dim healthy As Byte() = GoodStyle(form, "Main A").ToArray()
             Dim truncated As String = WriteStyle(work, "truncated.sty", healthy.Take(healthy.Length - 20))
             Dim good As String = WriteStyle(work, "good.sty", healthy)
-            Dim list As String = Path.Combine(work, "list.txt")
-            System.IO.File.WriteAllLines(list, {truncated, good})
-            RunGo(form, "list", list)
+            RunGo(form, "list", ListOf(work, truncated, good))
             Assert.Equal({truncated & " | Default CASM can not be used. "}, ListedRows(form))
             Assert.Equal(healthy, System.IO.File.ReadAllBytes(good))
         End Using
@@ -109,9 +105,7 @@ Public Class CheckTests
             ' A data byte of 160 makes readMidiFile reject the file's own initial measure.
             Dim corrupt As List(Of Byte) = GoodStyle(form, "Main A")
             corrupt(corrupt.IndexOf(176) + 3) = 160
-            Dim list As String = Path.Combine(work, "list.txt")
-            System.IO.File.WriteAllLines(list, {WriteStyle(work, "sff2.sty", sff2), WriteStyle(work, "sff1.sty", corrupt)})
-            RunGo(form, "list", list)
+            RunGo(form, "list", ListOf(work, WriteStyle(work, "sff2.sty", sff2), WriteStyle(work, "sff1.sty", corrupt)))
             Assert.Empty(ListedRows(form))
             Dim written As String = Latin1(Path.Combine(work, "sff1.sty"))
             Assert.Contains("SFF1", written, StringComparison.Ordinal)
@@ -129,9 +123,7 @@ Public Class CheckTests
             Dim bandInABox As String = WriteStyle(work, "b.sty", New Byte() {212, 48, 0, 2}.Concat(New Byte(199) {}))
             Dim noMainA As String = WriteStyle(work, "c.sty", GoodStyle(form, "Intro A", "Ending A"))
             Dim tiny As String = WriteStyle(work, "d.sty", StyleTrack(form).Take(99))
-            Dim list As String = Path.Combine(work, "list.txt")
-            System.IO.File.WriteAllLines(list, {notMidi, bandInABox, noMainA, tiny})
-            RunGo(form, "list", list)
+            RunGo(form, "list", ListOf(work, notMidi, bandInABox, noMainA, tiny))
             Assert.Equal({notMidi & " | Not a valid MIDI File. ", bandInABox & " | Band-In-A-Box Style File. ", noMainA & " | No Main A Error can not be repaired. "}, ListedRows(form))
             Assert.False(System.IO.File.Exists(tiny))
         End Using
@@ -150,9 +142,7 @@ Public Class CheckTests
                 noMarkers.RemoveRange(Latin1Of(noMarkers).IndexOf(name, StringComparison.Ordinal) - 4, 8)
             Next
             Dim files As String() = {WriteStyle(work, "header.sty", header), WriteStyle(work, "garbage.sty", healthy.Concat(New Byte() {1, 2, 3, 4, 5})), WriteStyle(work, "markers.sty", noMarkers)}
-            Dim list As String = Path.Combine(work, "list.txt")
-            System.IO.File.WriteAllLines(list, files)
-            RunGo(form, "list", list)
+            RunGo(form, "list", ListOf(work, files))
             Assert.Empty(ListedRows(form))
             Assert.Equal(healthy, System.IO.File.ReadAllBytes(files(0)))
             Assert.Equal(healthy, System.IO.File.ReadAllBytes(files(1)))
@@ -175,9 +165,7 @@ Public Class CheckTests
             Next
             Dim added As String = WriteStyle(work, "added.sty", withoutChanges)
             Dim refused As String = WriteStyle(work, "refused.sty", StyleTrack(form, "Main A"))
-            Dim list As String = Path.Combine(work, "list.txt")
-            System.IO.File.WriteAllLines(list, {added, refused})
-            RunGo(form, "list", list)
+            RunGo(form, "list", ListOf(work, added, refused))
             Assert.Equal({refused & " | Default CASM can not be used. "}, ListedRows(form))
             Assert.Equal(withoutChanges.Concat(casm), System.IO.File.ReadAllBytes(added))
         End Using
