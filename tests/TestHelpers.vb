@@ -129,7 +129,7 @@ Public Module TestHelpers
     ''' A file's bytes as one character each, to look for markers in.
     ''' </summary>
     Public Function Latin1(ByVal file As String) As String
-        Return System.IO.File.ReadAllText(file, Text.Encoding.GetEncoding(28591))
+        Return Latin1Of(System.IO.File.ReadAllBytes(file))
     End Function
 
     Public Function Latin1Of(ByVal bytes As IEnumerable(Of Byte)) As String
