@@ -40,6 +40,11 @@ Public Class CheckTests
             Answer("OK")
             form.Button1.PerformClick()
             Assert.Equal({top & " | Not a valid MIDI File. "}, ListedRows(form))
+
+            Dim unanswered As Timer = Answer("Cancel", "Yes")
+            form.StyleFileFolderCheckToolStripMenuItem.PerformClick()
+            unanswered.Stop()
+            Assert.Equal("Open folder: " & work, form.Label2.Text)
         End Using
     End Sub
 
@@ -67,15 +72,22 @@ Public Class CheckTests
             row(0) = "D" : row(2) = work & Path.DirectorySeparatorChar : row(3) = "b.sty" : row(17) = "no Main A" : row(23) = "Y"
             Dim other As String() = CType(row.Clone(), String())
             other(0) = "F" : other(3) = "c.sty"
+            ' The default CASM is added only to a file whose channels 1 to 8 have no program change.
+            Dim sff2 As List(Of Byte) = StyleTrack(form, "Main A").Select(Function(b) If(b >= &HC0 And b < &HC8, CByte(&HC8), b)).ToList()
+            sff2(37) = 50
+            Dim noCasm As String() = CType(row.Clone(), String())
+            noCasm(3) = "d.sty" : noCasm(17) = "-" : noCasm(23) = "N"
             Dim csv As String = Path.Combine(work, "export.csv")
-            System.IO.File.WriteAllLines(csv, {String.Join("|", row), String.Join("|", other)})
+            System.IO.File.WriteAllLines(csv, {String.Join("|", row), String.Join("|", other), String.Join("|", noCasm), ""})
+            WriteStyle(work, "d.sty", sff2)
             Answer("OK")
             RunGo(form, "csv", csv)
             Assert.Empty(ListedRows(form))
             Assert.Contains(Marker & "Main A", Latin1(file), StringComparison.Ordinal)
             Assert.DoesNotContain(Marker & "Main B", Latin1(file), StringComparison.Ordinal)
             Assert.Contains(Marker & "Main B", Latin1(skipped), StringComparison.Ordinal)
-            Assert.Equal("1 style files examined and 1 style files corrected.", form.StatusBar1.Text)
+            Assert.Contains("Ctb2", Latin1(Path.Combine(work, "d.sty")), StringComparison.Ordinal)
+            Assert.Equal("2 style files examined and 2 style files corrected.", form.StatusBar1.Text)
         End Using
     End Sub
 
@@ -123,9 +135,13 @@ Public Class CheckTests
             Dim bandInABox As String = WriteStyle(work, "b.sty", New Byte() {212, 48, 0, 2}.Concat(New Byte(199) {}))
             Dim noMainA As String = WriteStyle(work, "c.sty", GoodStyle(form, "Intro A", "Ending A"))
             Dim tiny As String = WriteStyle(work, "d.sty", StyleTrack(form).Take(99))
-            RunGo(form, "list", ListOf(work, notMidi, bandInABox, noMainA, tiny))
-            Assert.Equal({notMidi & " | Not a valid MIDI File. ", bandInABox & " | Band-In-A-Box Style File. ", noMainA & " | No Main A Error can not be repaired. "}, ListedRows(form))
+            ' Twenty sections and the CASM are more parts than writeFile has padding slots for.
+            Dim tooMany As Byte() = GoodStyle(form, "Main A", "Main B", "Main C", "Main D", "Intro A", "Intro B", "Intro C", "Intro D", "Ending A", "Ending B", "Ending C", "Ending D", "Fill In AA", "Fill In BB", "Fill In CC", "Fill In DD", "Fill In AB", "Fill In BA", "Main A", "Main B").ToArray()
+            Dim unwritable As String = WriteStyle(work, "e.sty", tooMany)
+            RunGo(form, "list", ListOf(work, notMidi, bandInABox, noMainA, tiny, unwritable))
+            Assert.Equal({notMidi & " | Not a valid MIDI File. ", bandInABox & " | Band-In-A-Box Style File. ", noMainA & " | No Main A Error can not be repaired. ", unwritable & " | Repaired file can not be written. "}, ListedRows(form))
             Assert.False(System.IO.File.Exists(tiny))
+            Assert.Equal(tooMany, System.IO.File.ReadAllBytes(unwritable))
         End Using
     End Sub
 

@@ -65,6 +65,12 @@ Public Class GridTests
             Assert.False(System.IO.File.Exists(files(0)))
             Assert.True(System.IO.File.Exists(Path.Combine(target, "a.sty")))
             Assert.Equal({files(1) & " | Not a valid MIDI File. "}, ListedRows(form))
+
+            form.DataGrid1.Select(0)
+            Answer("Cancel", "OK")
+            form.Button5.PerformClick()
+            Assert.True(System.IO.File.Exists(files(1)))
+            Assert.Equal({files(1) & " | Not a valid MIDI File. "}, ListedRows(form))
         End Using
     End Sub
 

@@ -35,8 +35,9 @@ Public Module TestHelpers
     ''' <summary>
     ''' Starts a timer that answers the next forms other than Form1 as they open, one a text, in
     ''' order, by clicking their button with that text. Call it before the call that shows them.
+    ''' Returns the timer, to stop it when a form is expected not to open.
     ''' </summary>
-    Public Sub Answer(ByVal ParamArray buttonTexts() As String)
+    Public Function Answer(ByVal ParamArray buttonTexts() As String) As Timer
         Dim pending As New Queue(Of String)(buttonTexts)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
@@ -55,7 +56,8 @@ Public Module TestHelpers
                                    Next
                                End Sub
         timer.Start()
-    End Sub
+        Return timer
+    End Function
 
     ''' <summary>
     ''' A style file track: Form1's default initial measure, then one measure of a note in each
