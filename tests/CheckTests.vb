@@ -72,8 +72,7 @@ Public Class CheckTests
             row(0) = "D" : row(2) = work & Path.DirectorySeparatorChar : row(3) = "b.sty" : row(17) = "no Main A" : row(23) = "Y"
             Dim other As String() = CType(row.Clone(), String())
             other(0) = "F" : other(3) = "c.sty"
-            ' The default CASM is added only to a file whose channels 1 to 8 have no program change.
-            Dim sff2 As List(Of Byte) = StyleTrack(form, "Main A").Select(Function(b) If(b >= &HC0 And b < &HC8, CByte(&HC8), b)).ToList()
+            Dim sff2 As List(Of Byte) = WithoutProgramChanges(StyleTrack(form, "Main A"))
             sff2(37) = 50
             Dim noCasm As String() = CType(row.Clone(), String())
             noCasm(3) = "d.sty" : noCasm(17) = "-" : noCasm(23) = "N"
@@ -174,11 +173,7 @@ Public Class CheckTests
         Using form As New Form1()
             form.Show()
             Dim casm As Byte() = DefaultCasm(form)
-            ' Channel pressure (D0 to D7) in place of program changes (C0 to C7).
-            Dim withoutChanges As List(Of Byte) = StyleTrack(form, "Main A")
-            For i As Integer = 100 To 276
-                If withoutChanges(i) >= &HC0 And withoutChanges(i) < &HC8 And withoutChanges(i - 1) < &H80 Then withoutChanges(i) += 16
-            Next
+            Dim withoutChanges As List(Of Byte) = WithoutProgramChanges(StyleTrack(form, "Main A"))
             Dim added As String = WriteStyle(work, "added.sty", withoutChanges)
             Dim refused As String = WriteStyle(work, "refused.sty", StyleTrack(form, "Main A"))
             RunGo(form, "list", ListOf(work, added, refused))

@@ -78,6 +78,17 @@ Public Module TestHelpers
     End Function
 
     ''' <summary>
+    ''' StyleTrack with channel pressure (D0 to D7) in place of the initial measure's program
+    ''' changes (C0 to C7), so that the default CASM can be added to it.
+    ''' </summary>
+    Public Function WithoutProgramChanges(ByVal track As List(Of Byte)) As List(Of Byte)
+        For i As Integer = 100 To 276
+            If track(i) >= &HC0 And track(i) < &HC8 And track(i - 1) < &H80 Then track(i) += 16
+        Next
+        Return track
+    End Function
+
+    ''' <summary>
     ''' The default CASM block of format 1, as Form1's nocasm holds it once it has looked at a file.
     ''' </summary>
     Public Function DefaultCasm(ByVal form As Form1) As Byte()
