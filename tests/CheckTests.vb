@@ -68,24 +68,18 @@ Public Class CheckTests
             form.Show()
             Dim file As String = WriteStyle(work, "b.sty", GoodStyle(form, "Main B", "Main C"))
             Dim skipped As String = WriteStyle(work, "c.sty", GoodStyle(form, "Main B"))
-            Dim row As String() = Enumerable.Repeat("-", 24).ToArray()
-            row(0) = "D" : row(2) = work & Path.DirectorySeparatorChar : row(3) = "b.sty" : row(17) = "no Main A" : row(23) = "Y"
-            Dim other As String() = CType(row.Clone(), String())
-            other(0) = "F" : other(3) = "c.sty"
             Dim sff2 As List(Of Byte) = WithoutProgramChanges(StyleTrack(form, "Main A"))
             sff2(37) = 50
-            Dim noCasm As String() = CType(row.Clone(), String())
-            noCasm(3) = "d.sty" : noCasm(17) = "-" : noCasm(23) = "N"
+            Dim noCasm As String = WriteStyle(work, "d.sty", sff2)
             Dim csv As String = Path.Combine(work, "export.csv")
-            System.IO.File.WriteAllLines(csv, {String.Join("|", row), String.Join("|", other), String.Join("|", noCasm), ""})
-            WriteStyle(work, "d.sty", sff2)
+            System.IO.File.WriteAllLines(csv, {ExportRow("D", file, "no Main A", "Y"), ExportRow("F", skipped, "no Main A", "Y"), ExportRow("D", noCasm, "-", "N"), ""})
             Answer("OK")
             RunGo(form, "csv", csv)
             Assert.Empty(ListedRows(form))
             Assert.Contains(Marker & "Main A", Latin1(file), StringComparison.Ordinal)
             Assert.DoesNotContain(Marker & "Main B", Latin1(file), StringComparison.Ordinal)
             Assert.Contains(Marker & "Main B", Latin1(skipped), StringComparison.Ordinal)
-            Assert.Contains("Ctb2", Latin1(Path.Combine(work, "d.sty")), StringComparison.Ordinal)
+            Assert.Contains("Ctb2", Latin1(noCasm), StringComparison.Ordinal)
             Assert.Equal("2 style files examined and 2 style files corrected.", form.StatusBar1.Text)
         End Using
     End Sub

@@ -6,10 +6,8 @@ Public Class InitialMeasureTests
     ''' </summary>
     Private Function RepairMidiError(ByVal form As Form1, ByVal work As String, ByVal own As List(Of Byte)) As Byte()
         Dim file As String = WriteStyle(work, Guid.NewGuid().ToString("N") & ".sty", own)
-        Dim row As String() = Enumerable.Repeat("-", 24).ToArray()
-        row(0) = "D" : row(2) = Path.GetDirectoryName(file) & Path.DirectorySeparatorChar : row(3) = Path.GetFileName(file) : row(17) = "midi error" : row(23) = "Y"
         Dim csv As String = Path.Combine(work, "export.csv")
-        System.IO.File.WriteAllText(csv, String.Join("|", row))
+        System.IO.File.WriteAllText(csv, ExportRow("D", file, "midi error", "Y"))
         Answer("OK")
         RunGo(form, "csv", csv)
         Assert.Empty(ListedRows(form))

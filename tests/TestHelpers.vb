@@ -129,6 +129,16 @@ Public Module TestHelpers
     End Function
 
     ''' <summary>
+    ''' One line of the CSV export: the kind of row, the file's folder and name, the reported
+    ''' errors and "N" when the CASM is reported missing; every other field is "-".
+    ''' </summary>
+    Public Function ExportRow(ByVal kind As String, ByVal file As String, ByVal errors As String, ByVal casm As String) As String
+        Dim row As String() = Enumerable.Repeat("-", 24).ToArray()
+        row(0) = kind : row(2) = Path.GetDirectoryName(file) & Path.DirectorySeparatorChar : row(3) = Path.GetFileName(file) : row(17) = errors : row(23) = casm
+        Return String.Join("|", row)
+    End Function
+
+    ''' <summary>
     ''' Sets the choice as the File menu leaves it after its dialog, then presses Go.
     ''' </summary>
     Public Sub RunGo(ByVal form As Form1, ByVal mode As String, ByVal file As String)
