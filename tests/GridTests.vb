@@ -69,6 +69,7 @@ Public Class GridTests
             form.DataGrid1.Select(0)
             Answer("Cancel", "OK")
             form.Button5.PerformClick()
+            Assert.Equal("Destination Folder Not Selected", form.StatusBar1.Text)
             Assert.True(System.IO.File.Exists(files(1)))
             Assert.Equal({files(1) & " | Not a valid MIDI File. "}, ListedRows(form))
         End Using
@@ -95,22 +96,6 @@ Public Class GridTests
             Assert.Equal(200, New FileInfo(existing).Length)
             Assert.True(System.IO.File.Exists(files(0)))
             Assert.Equal({files(1) & " | Not a valid MIDI File. "}, ListedRows(form))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub MoveWithNoFolderChosenSaysSoAndKeepsTheRows()
-        Dim work As String = NewWorkFolder()
-        Using form As New Form1()
-            form.Show()
-            Dim files As String() = ListTwo(form, work)
-            form.DataGrid1.Select(0)
-            form.FolderBrowserDialog1.SelectedPath = ""
-            Answer("Cancel", "OK")
-            form.Button5.PerformClick()
-            Assert.Equal("Destination Folder Not Selected", form.StatusBar1.Text)
-            Assert.True(System.IO.File.Exists(files(0)))
-            Assert.Equal(2, ListedRows(form).Length)
         End Using
     End Sub
 
